@@ -16,10 +16,10 @@ Public Class registrationbox
     End Sub
 
     ''' <summary>
-    ''' Hiding keeps the instance and its text for the next Show.
+    ''' Closing ends the dialog; the shared name and key stay for the next one.
     ''' </summary>
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
 #End Region
@@ -55,7 +55,7 @@ Public Class registrationbox
                 MsgBox("Registration failed.", MsgBoxStyle.OkOnly, "Error")
             End Try
         End If
-        Me.Hide()
+        Me.Close()
 
     End Sub
 

@@ -31,12 +31,18 @@ Public Class DialogTests
     Public Sub RegistrationWithAWrongKeyIsStoredAndRefused()
         Using answers As New Dialogs
             Dim main As Project1.bitratewriter = Start(answers)
-            Dim registration As New Project1.registrationbox
-            registration.Show()
-            registration.Controls("regname").Text = "Some User"
-            registration.Controls("regkey").Text = "12345-67890-ABCDE-F0123"
-            CType(registration.Controls("Button1"), Button).PerformClick()
+            Dim enter As New Timer With {.Interval = 100}
+            AddHandler enter.Tick, Sub()
+                                       enter.Stop()
+                                       Dim registration As Form = Application.OpenForms("registrationbox")
+                                       registration.Controls("regname").Text = "Some User"
+                                       registration.Controls("regkey").Text = "12345-67890-ABCDE-F0123"
+                                       CType(registration.Controls("Button1"), Button).PerformClick()
+                                   End Sub
+            enter.Start()
+            main.Menu.MenuItems(3).MenuItems(2).PerformClick()
             Try
+                Assert.True(main.Enabled)
                 Assert.StartsWith("Error: Registration failed!", answers.Messages.Last())
                 Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\AlbumBitrateChecker")
                 Assert.Equal("Some User", key.GetValue("regname"))
