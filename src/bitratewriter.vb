@@ -859,6 +859,7 @@ Public Class bitratewriter
             ismpc = False
             iswma = False
             ogg = False
+            ft = ""
 
             CurFolder = List1.Items.Item(i)
             fb.Currentfoldername.Text = CurFolder

@@ -118,6 +118,7 @@ Public Class checkbitrates
             formatone = False
             lines = False
             ogg = False
+            cf = ""
             detectedone = List1.Items(i)
             busy.Currentfoldername.Text = detectedone
             busy.Refresh()

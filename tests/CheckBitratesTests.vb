@@ -9,6 +9,7 @@ Public Class CheckBitratesTests
         VbrMp3(Path.Combine(root, "Variable", "1.mp3"))
         Save(Path.Combine(root, "Lossless", "1.flac"), New Byte(9) {})
         Save(Path.Combine(root, "Nothing", "notes.txt"), New Byte(9) {})
+        Directory.CreateDirectory(Path.Combine(root, "Empty"))
         File.Copy(DataFile("album.wma"), Path.Combine(Directory.CreateDirectory(Path.Combine(root, "Windows")).FullName, "1.wma"))
         File.Copy(DataFile("album.ogg"), Path.Combine(Directory.CreateDirectory(Path.Combine(root, "Open Vorbis Album")).FullName, "1.ogg"))
         Using answers As New Dialogs
