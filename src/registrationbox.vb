@@ -25,7 +25,7 @@ Public Class registrationbox
 #End Region
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' Disabled boxes mean Load already accepted the stored pair, so OK only hides.
+        ' Disabled boxes mean Load already accepted the stored pair, so OK only closes the dialog.
         If Me.regname.Enabled = True Then
             Dim BWStartRoutine As New bitratewriter
             sRegKey = Me.regkey.Text
