@@ -145,7 +145,7 @@ Public Class checktags
             End If
             'Mark folder as containing MP3s w/o tags
             If notags = True Then
-                folders.Items.Add(Replace((mp3path), folder + "\", "") + albumname)
+                folders.Items.Add(albumname)
                 folders.Refresh()
                 nofirstartist = True
             End If
