@@ -17,14 +17,15 @@ Public Class WMFSDKCalls
 
         ' Creates the metadata editor
         hr = WMFSDKWrapper.WMFSDKFunctions.WMCreateEditor(_editor)
-        hr_int = Convert.ToInt32(hr)
+        ' The bits are taken as they are, so a failing HRESULT, top bit set, gives a negative value.
+        hr_int = BitConverter.ToInt32(BitConverter.GetBytes(hr), 0)
         ' Without an editor there is nothing to close, so this exit skips Close.
         If hr_int <> 0 Then
             Return attributes
         End If
         ' Open the file for editing
         hr = _editor.Open(filename)
-        hr_int = Convert.ToInt32(hr)
+        hr_int = BitConverter.ToInt32(BitConverter.GetBytes(hr), 0)
         If hr_int <> 0 Then
             _editor.Close()
             Return attributes
@@ -146,9 +147,8 @@ Public Class WMFSDKCalls
             ' The Catch turns that into a one-byte array.
             hr_int = Convert.ToInt32(hr)
             If hr_int = 0 Then
-                ' VB array bounds are inclusive, so this holds pValueLen + 1 bytes and the spare
-                ' last byte stays 0.
-                Dim AttributeBuffer(Convert.ToInt32(pValueLen)) As Byte
+                ' VB array bounds are inclusive, so this holds exactly pValueLen bytes.
+                Dim AttributeBuffer(Convert.ToInt32(pValueLen) - 1) As Byte
                 hr = headerInfo.GetAttributeByName(wStreamNum, name, pType, AttributeBuffer, pValueLen)
                 hr_int = Convert.ToInt32(hr)
                 If hr_int = 0 Then
@@ -173,15 +173,15 @@ Public Class WMFSDKCalls
         ElseIf value.Length >= 2 Then
             If CByte(value.GetValue(0)) = &HFF AndAlso CByte(value.GetValue(1)) = &HFE Then
                 ' this is utf-16 (Little Endian)
-                Return New String(Encoding.Unicode.GetChars(value))
+                Return Encoding.Unicode.GetString(value, 2, value.Length - 4)
             ElseIf CByte(value.GetValue(0)) = &HFE AndAlso CByte(value.GetValue(1)) = &HFF Then
                 ' this is big endian
-                Return New String(Encoding.BigEndianUnicode.GetChars(value))
+                Return Encoding.BigEndianUnicode.GetString(value, 2, value.Length - 4)
             Else
                 ' probably utf-16 (Little Endian) without any BOM signature
                 Dim _sb As New StringBuilder(value.Length \ 2)
-                ' Stopping at Length - 4 skips the final two-byte unit, the terminating null. With
-                ' the spare byte, "AB" arrives as 7 bytes, and indices 0 and 2 yield "AB".
+                ' Stopping at Length - 4 skips the final two-byte unit, the terminating null. "AB"
+                ' arrives as 6 bytes, and indices 0 and 2 yield "AB".
                 For _index As Integer = 0 To (value.Length - 4) Step 2
                     _sb.Append(BitConverter.ToChar(value, _index))
                 Next

@@ -7,6 +7,8 @@ Public Class WmaTests
         Assert.Equal("The Testers", info.Authors)
         Assert.Equal("First Light", info.AlbumTitle)
         Assert.InRange(info.Duration, 9000000D, 11000000D)
+        Assert.Equal("01-0A-2B", info.TOC)
+        Assert.Equal(0, Project1.WMFSDKCalls.GetAttributes(DataFile("missing.wma")).Bitrate)
     End Sub
 
     <Fact>
