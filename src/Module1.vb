@@ -29,7 +29,7 @@ Module Module1
         Dim Genre As Short
         Dim Track As String
         Dim VBR As Boolean
-        Dim Frames As Short
+        Dim Frames As Integer
     End Structure
 
     ''' <summary>
@@ -106,7 +106,6 @@ Module Module1
             Next
             Dim s As String = ByteToBit(b)
             FrameCount = BinToDec(s)
-            ' Frames is a Short and holds at most 32767.
             GetMP3Info.Frames = FrameCount
         Else
             GetMP3Info.VBR = False
@@ -120,13 +119,13 @@ Module Module1
 5:
         If Not ReadTag Then GoTo 10
         Dim strTagArea As New VB6.FixedLengthString(256)
-        ' Reads the last 256 bytes. The ID3v1 tag is the final 128 of them and begins with "TAG",
-        ' which is found without regard to case.
+        ' Reads the last 256 bytes. The ID3v1 tag is the final 128 of them, from position 129, and
+        ' begins with "TAG".
         FileGet(intFileNumber, strTagArea.Value, Temp - 255, False)
         FileClose(intFileNumber)
         REM Get MP3-Tag
         Dim PosTAG
-        PosTAG = InStr(1, strTagArea.Value, "tag", vbTextCompare)
+        If Mid(strTagArea.Value, 129, 3) = "TAG" Then PosTAG = 129 Else PosTAG = 0
         If PosTAG = 0 Then
             GetMP3Info.HasTag = False
             GetMP3Info.Songname = ""
@@ -178,7 +177,7 @@ Module Module1
         Select Case VersionID
             Case 1
                 tmpArray = New Object() {44100, 48000, 32000}
-            Case 27
+            Case 2
                 tmpArray = New Object() {22050, 24000, 16000}
             Case Else
                 Freq = 0
@@ -203,9 +202,9 @@ Module Module1
                     tmpArray = New Object() {0, 32, 48, 56, 64, 80, 96, 112, 128, 160, 192, 224, 256, 320, 384}
                 Case 13
                     tmpArray = New Object() {0, 32, 40, 48, 56, 64, 80, 96, 112, 128, 160, 192, 224, 256, 320}
-                Case 255
+                Case 21
                     tmpArray = New Object() {0, 32, 48, 56, 64, 80, 96, 112, 128, 144, 160, 176, 192, 224, 256}
-                Case 255
+                Case 22, 23
                     tmpArray = New Object() {0, 8, 16, 24, 32, 40, 48, 56, 64, 80, 96, 112, 128, 144, 160}
                 Case Else
                     avBit = 1
@@ -275,7 +274,9 @@ Module Module1
         Dim Genres
         Genres = New Object() {"Blues", "Classic Rock", "Country", "Dance", "Disco", "Funk", "Grunge", "Hip -Hop", "Jazz", "Metal", "New Age", "Oldies", "Other", "Pop", "R&b", "Rap", "Reggae", "Rock", "Techno", "Industrial", "Alternative", "Ska", "Death Metal", "Pranks", "Soundtrack", "Euro -Techno", "Ambient", "Trip -Hop", "Vocal", "Jazz Funk", "Fusion", "Trance", "Classical", "Instrumental", "Acid", "House", "Game", "Sound Clip", "Gospel", "Noise", "AlternRock", "Bass", "Soul", "Punk", "Space", "Meditative", "Instrumental Pop", "Instrumental Rock", "Ethnic", "Gothic", "Darkwave", "Techno -Industrial", "Electronic", "Pop -Folk", "Eurodance", "Dream", "Southern Rock", "Comedy", "Cult", "Gangsta", "Top 40", "Christian Rap", "Pop/Funk", "Jungle", "Native American", "Cabaret", "New Wave", "Psychadelic", "Rave", "Showtunes", "Trailer", "Lo -Fi", "Tribal", "Acid Punk", "Acid Jazz", "Polka", "Retro", "Musical", "Rock & Roll", "Hard Rock", "Folk", "Folk/Rock", "National Folk", "Swing", "Bebob", "Latin", "Revival", "Celtic", "Bluegrass", "Avantgarde", "Gothic Rock", "Progressive Rock", "Psychedelic Rock", "Symphonic Rock", "Slow Rock", "Big Band", "Chorus", "Easy Listening", "Acoustic", "Humour", "Speech", "Chanson", "Opera", "Chamber Music", "Sonata", "Symphony", "Booty Bass", "Primus", "Porn Groove", "Satire", "Slow Jam", "Club", "Tango", "Samba", "Folklore", "Ballad", "Power Ballad", "Rhythmic Soul", "Freestyle", "Duet", "Punk Rock", "Drum Solo", "A Cappella", "Euro - House", "Dance Hall", "Goa", "Drum & Bass", "Club - House", "Hardcore", "Terror", "Indie", "BritPop", "Negerpunk", "Polsk Punk", "Beat", "Christian Gangsta Rap", "Heavy Metal", "Black Metal", "Crossover", "Contemporary Christian", "Christian Rock", "Merengue", "Salsa", "Thrash Metal", "Anime", "JPop", "Synthpop"}
 
-        ' Index counts from 0, which is "Blues".
+        ' Index counts from 0, which is "Blues". 255, set for a file without a tag, is past the table
+        ' and gives "".
+        If Index > UBound(Genres) Then Return ""
         Return (Genres(Index))
     End Function
 

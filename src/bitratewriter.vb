@@ -50,7 +50,8 @@ Public Class bitratewriter
         Dim s As String = Space$(256)
         Dim i As Long = GetShortPathName(LongFileName, s, Len(s))
 
-        ShortFileName = s
+        ' i is the length of the short name, or 0 when there is none.
+        ShortFileName = If(i > 0, Microsoft.VisualBasic.Left(s, i), LongFileName)
 
     End Function
 
@@ -338,8 +339,8 @@ Public Class bitratewriter
 
             fb.Update()
 
-            ' Any exception inside this block ends the scan of the current folder. Whatever totals
-            ' were gathered before it are still used below.
+            ' Any exception inside this block ends the scan of the current folder, which is then
+            ' listed as an error and left as it is.
             Try
 
                 File1.Path = CurFolder
@@ -368,7 +369,7 @@ Public Class bitratewriter
 
                             If bitrate >= 0 Then
 
-                                isvbr = fso.MPEGHeader.VBR
+                                If fso.MPEGHeader.VBR Then isvbr = True
 
 
                                 If bitrate_is_vbr(bitrate) Then
@@ -426,6 +427,8 @@ Public Class bitratewriter
 
                             bitrate = ""
                             bitrate = GetWMAFileProperties(ft).Bitrate
+                            ' A WMA whose properties cannot be read comes back with bitrate 0.
+                            If bitrate = 0 Then Throw New IO.IOException("Cannot read " & ft)
 
 
                             ' Scales the WMA rate down by 1000 before CInt, which rounds half to
@@ -526,6 +529,9 @@ Public Class bitratewriter
                 End If
 
             Catch ex As Exception
+                filetextinfo = filetextinfo & CurFolder & Chr(13) & Chr(10)
+                errorslog = True
+                Continue For
             End Try
 
             'if there are no hits, then there are no mp3s 
@@ -655,7 +661,7 @@ Public Class bitratewriter
 
             If iswma = True Then
                 If isvbr Then
-                    outputstring = Replace(CStr(CurFolder), " [wma " & lowestb & "k VBR]", "") & " [wma " & AvBitrate & "k VBR]"
+                    outputstring = Replace(CStr(CurFolder), " [wma " & AvBitrate & "k VBR]", "") & " [wma " & AvBitrate & "k VBR]"
                 Else
                     outputstring = Replace(CStr(CurFolder), " [wma " & lowestb & "k]", "") & " [wma " & lowestb & "k]"
                 End If
@@ -665,7 +671,7 @@ Public Class bitratewriter
             If ogg = True Then
 
                 If isvbr Then
-                    outputstring = Replace(CurFolder, " [ogg " & lowestb & "k VBR]", "") & " [ogg " & AvBitrate & "k VBR]"
+                    outputstring = Replace(CurFolder, " [ogg " & AvBitrate & "k VBR]", "") & " [ogg " & AvBitrate & "k VBR]"
                 Else
                     outputstring = Replace(CStr(CurFolder), " [ogg " & lowestb & "k]", "") & " [ogg " & lowestb & "k]"
                 End If
@@ -859,7 +865,6 @@ Public Class bitratewriter
             ismpc = False
             iswma = False
             ogg = False
-            ft = ""
 
             CurFolder = List1.Items.Item(i)
             fb.Currentfoldername.Text = CurFolder
@@ -893,7 +898,7 @@ Public Class bitratewriter
 
                             If bitrate >= 0 Then
 
-                                isvbr = fso.MPEGHeader.VBR
+                                If fso.MPEGHeader.VBR Then isvbr = True
 
                                 If bitrate_is_vbr(bitrate) Then
                                     isvbr = True
@@ -938,6 +943,8 @@ Public Class bitratewriter
 
                             bitrate = ""
                             bitrate = GetWMAFileProperties(ft).Bitrate
+                            ' A WMA whose properties cannot be read comes back with bitrate 0.
+                            If bitrate = 0 Then Throw New IO.IOException("Cannot read " & ft)
 
                             bitrate = CStr(CInt((bitrate - 500) / 1000))
                             If bitrate = 161 Then
@@ -1006,25 +1013,26 @@ Public Class bitratewriter
                             End If
                         End If
 
+                        If InStr(ft, ".flac") Then
+                            isflac = True
+                        End If
+
+                        If InStr(ft, ".ape") Then
+                            ccbr = True
+                        End If
+
+                        If InStr(ft, ".mpc") Then
+                            ismpc = True
+                        End If
+
                     Next
-                End If
-
-                If InStr(ft, ".flac") Then
-                    isflac = True
-                End If
-
-                If InStr(ft, ".ape") Then
-                    ccbr = True
-                End If
-
-                If InStr(ft, ".mpc") Then
-                    ismpc = True
                 End If
 
 
             Catch ex As Exception
-
-
+                filetextinfo = filetextinfo & CurFolder & Chr(13) & Chr(10)
+                errorslog = True
+                Continue For
             End Try
 
 
@@ -1050,7 +1058,7 @@ Public Class bitratewriter
                     'look for vbrs
                     For p = 1 To nrofdetectformats
                         If (InStr(outputstring, "vbr") > 0 = True) Or (InStr(outputstring, "VBR")) Then
-                            For j = 0 To 360
+                            For j = 420 To 0 Step -1
 
                                 vbrtext = Replace(detectformat(p), "bitrate", Trim(Str(j)))
 
@@ -1140,7 +1148,7 @@ Public Class bitratewriter
             If iswma = True Then
 
                 If isvbr Then
-                    outputstring = Replace(CStr(CurFolder), " [wma " & lowestb & "k VBR]", "") & " [wma " & AvBitrate & "k VBR]"
+                    outputstring = Replace(CStr(CurFolder), " [wma " & AvBitrate & "k VBR]", "") & " [wma " & AvBitrate & "k VBR]"
 
                 Else
 
@@ -1155,7 +1163,7 @@ Public Class bitratewriter
             If ogg = True Then
 
                 If isvbr Then
-                    outputstring = Replace(CurFolder, " [ogg " & lowestb & "k VBR]", "") & " [ogg " & AvBitrate & "k VBR]"
+                    outputstring = Replace(CurFolder, " [ogg " & AvBitrate & "k VBR]", "") & " [ogg " & AvBitrate & "k VBR]"
 
                 Else
 
@@ -1569,7 +1577,7 @@ Public Class bitratewriter
             If mymp3s Then
 
                 ' Each path is written relative to the selected folder.
-                outputstring = Replace(itm.ToString(), Dir2.Path & "\", "")
+                outputstring = Replace(itm.ToString(), Dir2.Path.TrimEnd("\"c) & "\", "")
                 streamObj.WriteLine(outputstring)
             End If
 
@@ -1658,6 +1666,7 @@ Public Class bitratewriter
         Loop Until bitrates(i) = "</bitrates>"
         bitrates(i) = ""
         nrofbitrates = i - 1
+        streamObj.Close()
 
     End Sub
 
@@ -1897,6 +1906,7 @@ Public Class bitratewriter
         buffer = myStreamReader.ReadToEnd()
 
         myProcess.WaitForExit()
+        myProcess.Dispose()
 
         Return buffer
 

@@ -9,8 +9,8 @@ Public Class checkbitrates
     Private Declare Ansi Function GetShortPathName Lib "kernel32" Alias "GetShortPathNameA" (ByVal LongName As String, ByVal ShortName As String, ByVal bufsize As Integer) As Long
 
     ''' <summary>
-    ''' Returns the short 8.3 form of a path in a 256-character buffer, so ogginfo gets a path
-    ''' without spaces.
+    ''' Returns the short 8.3 form of a path, so ogginfo gets a path without spaces, or the path
+    ''' itself when it has none.
     ''' </summary>
     Public Function ShortFileName(ByVal LongFileName As String) As String
         '-retourneert de korte naam van een bestand
@@ -19,8 +19,8 @@ Public Class checkbitrates
         shortName = Space(256)
 
         ' Krijg de korte bestandsnaam
-        GetShortPathName(LongFileName, shortName, Len(shortName))
-        Return shortName
+        Dim length As Long = GetShortPathName(LongFileName, shortName, Len(shortName))
+        Return If(length > 0, Strings.Left(shortName, length), LongFileName)
 
     End Function
 
@@ -118,7 +118,6 @@ Public Class checkbitrates
             formatone = False
             lines = False
             ogg = False
-            cf = ""
             detectedone = List1.Items(i)
             busy.Currentfoldername.Text = detectedone
             busy.Refresh()
@@ -148,8 +147,8 @@ Public Class checkbitrates
                             End Try
                             If bitrate >= 0 Then
 
-                                ' Each MP3 overwrites vbr with its own header flag.
-                                vbr = audiofile.MPEGHeader.VBR
+                                ' Any MP3 whose header says VBR makes the folder VBR.
+                                If audiofile.MPEGHeader.VBR Then vbr = True
 
                                 If bitratewr.bitrate_is_vbr(bitrate) Then vbr = True
 
@@ -259,14 +258,14 @@ Public Class checkbitrates
 
                         End If
 
+                        ' Any file name of the folder sets these markers, and the test is case
+                        ' sensitive. isdir, hasmp3s and formatone carry the FLAC, APE and MPC
+                        ' markers used below.
+                        If InStr(cf, ".flac") Then isdir = True
+                        If InStr(cf, ".ape") Then hasmp3s = True
+                        If InStr(cf, ".mpc") Then formatone = True
                     Next a
                 End If
-                ' Only the last file name from the loop decides these markers, and the test is
-                ' case sensitive. isdir, hasmp3s and formatone carry the FLAC, APE and MPC markers
-                ' used below.
-                If InStr(cf, ".flac") Then isdir = True
-                If InStr(cf, ".ape") Then hasmp3s = True
-                If InStr(cf, ".mpc") Then formatone = True
             Catch ex2 As Exception
             End Try
 
@@ -294,9 +293,9 @@ Public Class checkbitrates
                     For detectloop = 1 To bitratewriter.nrofdetectformats
 
                         ' Existing VBR labels are stripped only when the name already contains vbr
-                        ' or VBR, trying every value from 0 to 360.
+                        ' or VBR, trying every value from 420 down to 0.
                         If InStr(CType(albumname, String), "vbr") > 0 Or InStr(CType(albumname, String), "VBR") Then
-                            For abitrate = 0 To 360
+                            For abitrate = 420 To 0 Step -1
                                 detectpattern = Replace(bitratewriter.detectformat(detectloop), "bitrate", Trim(Str(abitrate)))
                                 If InStr(CType(albumname, String), detectpattern) > 0 Then
                                     albumname = Replace(CType(albumname, String), detectpattern, "")
@@ -355,23 +354,24 @@ Public Class checkbitrates
                 End If
 
             End If
-            ' Each marker line replaces albumname with the full folder path. The Replace removes
-            ' an existing marker so it is not doubled. Later lines win, so WMA and Ogg labels
-            ' override lossless markers.
+            ' Each marker line replaces albumname with the full folder path, which is then listed
+            ' as it is. The Replace removes an existing marker so it is not doubled. Later lines
+            ' win, so WMA and Ogg labels override lossless markers.
+            If isdir Or hasmp3s Or formatone Or lines Or ogg Then source1 = ""
             If isdir = True Then albumname = Replace(detectedone, " [FLAC]", "") & " [FLAC]"
             If hasmp3s = True Then albumname = Replace(detectedone, " [APE]", "") & " [APE]"
             If formatone = True Then albumname = Replace(detectedone, " [MPC]", "") & " [MPC]"
 
             If lines = True Then
                 If vbr Then
-                    albumname = Replace(detectedone, " [wma " & tbr & "k VBR]", "") & " [wma " & averagebitrate & "k VBR]"
+                    albumname = Replace(detectedone, " [wma " & averagebitrate & "k VBR]", "") & " [wma " & averagebitrate & "k VBR]"
                 Else
                     albumname = Replace(detectedone, " [wma " & tbr & "k]", "") & " [wma " & tbr & "k]"
                 End If
             End If
             If ogg Then
                 If vbr Then
-                    albumname = Replace(detectedone, " [ogg " & tbr & "k VBR]", "") & " [ogg " & averagebitrate & "k VBR]"
+                    albumname = Replace(detectedone, " [ogg " & averagebitrate & "k VBR]", "") & " [ogg " & averagebitrate & "k VBR]"
                 Else
                     albumname = Replace(detectedone, " [ogg " & tbr & "k]", "") & " [ogg " & tbr & "k]"
                 End If
@@ -381,7 +381,7 @@ Public Class checkbitrates
             If albumname <> "" Then
                 ' Paths are shown relative to the chosen root. For a folder directly under the
                 ' root, source1 becomes empty.
-                folders.Items.Add(Replace(source1, folderstowrite + "\", "") + albumname)
+                folders.Items.Add(Replace(source1, folderstowrite.TrimEnd("\"c) + "\", "") + albumname)
                 folders.Refresh()
             End If
         Next i
@@ -462,6 +462,7 @@ Public Class checkbitrates
 
         ' Prozess abwarten bis beendet
         p.WaitForExit()
+        p.Dispose()
         Return Output
 
     End Function

@@ -31,13 +31,14 @@ Public Module Albums
     End Sub
 
     ''' <summary>
-    ''' A Xing VBR file of 441 frames in 216,000 bytes at 44100 Hz: 150 kbps on average.
+    ''' A Xing VBR file at 44100 Hz, sized for the given average: by default 441 frames in 216,000
+    ''' bytes, 150 kbps.
     ''' </summary>
-    Public Sub VbrMp3(ByVal file As String)
-        Dim data(215999) As Byte
+    Public Sub VbrMp3(ByVal file As String, Optional ByVal kbps As Integer = 150, Optional ByVal frames As Integer = 441)
+        Dim data(CInt(kbps * 144000L * frames / 44100) - 1) As Byte
         data(0) = &HFF : data(1) = &HFB : data(2) = &H90
         Encoding.ASCII.GetBytes("Xing").CopyTo(data, 36)
-        data(46) = 1 : data(47) = &HB9
+        BitConverter.GetBytes(frames).Reverse().ToArray().CopyTo(data, 44)
         Save(file, data)
     End Sub
 

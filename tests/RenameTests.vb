@@ -13,7 +13,9 @@ Public Class RenameTests
         VbrMp3(Path.Combine(root, "Variable", "1.mp3"))
         Mp3(Path.Combine(root, "Artist", "Album", "1.mp3"), 192)
         Save(Path.Combine(root, "Lossless", "1.flac"), New Byte(9) {})
-        Dim tagged As String() = {"Artist", "Constant [128k]", "Lossless [FLAC]", "Mixed [128-192k]", "Variable [150k VBR]"}
+        File.Copy(DataFile("album.ogg"), Path.Combine(Directory.CreateDirectory(Path.Combine(root, "Vorbis")).FullName, "1.ogg"))
+        File.Copy(DataFile("vbr.ogg"), Path.Combine(root, "Vorbis", "2.ogg"))
+        Dim tagged As String() = {"Artist", "Constant [128k]", "Lossless [FLAC]", "Mixed [128-192k]", "Variable [150k VBR]", "Vorbis [ogg 152k VBR]"}
         Using answers As New Dialogs
             Dim form As Project1.bitratewriter = Start(answers, root)
             For pass As Integer = 1 To 2
@@ -31,6 +33,7 @@ Public Class RenameTests
         Dim root As String = NewRoot()
         Mp3(Path.Combine(root, "New", "1.mp3"), 128)
         Save(Path.Combine(root, "Artist", "Fresh", "1.flac"), New Byte(9) {})
+        Save(Path.Combine(root, "Artist", "Fresh", "cover.jpg"), New Byte(9) {})
         Mp3(Path.Combine(root, "Artist", "Old [192k]", "1.mp3"), 128)
         Mp3(Path.Combine(root, "Artist", "Old [192k]", "CD1", "1.mp3"), 128)
         Using answers As New Dialogs
