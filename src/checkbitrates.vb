@@ -32,17 +32,17 @@ Public Class checkbitrates
         '-vult de listbox met ALLE folders van de geselecteerde hoofdfolder
         Me.Show()
         Cursor = Cursors.WaitCursor
-        Dim formatone As Boolean
-        Dim vbr, lines, isdir, hasmp3s As Boolean
-        Dim tbr, bitrate, detectedone, detectpattern As String
+        Dim ismpc As Boolean
+        Dim vbr, iswma, isflac, isape As Boolean
+        Dim lowestb, bitrate, detectedone, detectpattern As String
         Dim temp As Object
-        Dim sbr As String
+        Dim highestb As String
         Dim writetext As String
         Dim newfile, cf As String
         Dim albumname As Object
         Dim source1 As String
-        Dim i, a, detectloop, abitrate, abitrate2, i2, averagebitrate, slashpos, folderindex As Integer
-        Dim temp2, ogg As Boolean
+        Dim i, a, detectloop, abitrate, abitrate2, totalhits, averagebitrate, slashpos, folderindex As Integer
+        Dim skip, ogg As Boolean
         Dim busy As New busybox
         busy.Owner = Me
         busy.Show()
@@ -108,15 +108,15 @@ Public Class checkbitrates
             Application.DoEvents()
             busy.ProgressBar1.Increment(1)
             busy.Text = "Processing folder " & List1.Items.Count - i & " of " & List1.Items.Count
-            tbr = ""
-            sbr = ""
+            lowestb = ""
+            highestb = ""
             skipfolder = False
             vbr = False
             albumname = ""
-            isdir = False
-            hasmp3s = False
-            formatone = False
-            lines = False
+            isflac = False
+            isape = False
+            ismpc = False
+            iswma = False
             ogg = False
             detectedone = List1.Items(i)
             busy.Currentfoldername.Text = detectedone
@@ -125,7 +125,7 @@ Public Class checkbitrates
                 Me.File1.Path = detectedone '-voor elke folder in de hoofdfolder
 
                 newfile = ""
-                i2 = 0
+                totalhits = 0
                 iab = 0
 
                 If File1.Items.Count > 0 Then
@@ -154,34 +154,34 @@ Public Class checkbitrates
 
                                 newfile = newfile & " - " & bitrate & vbCrLf
 
-                                i2 = i2 + bitrate
+                                totalhits = totalhits + bitrate
                                 iab = iab + 1
 
 
-                                ' tbr tracks the lowest bitrate and sbr the highest. Val compares
-                                ' them as numbers because both are strings.
-                                If tbr = "" Then
-                                    tbr = bitrate
+                                ' Val compares the lowest and highest bitrates as numbers because both
+                                ' are strings.
+                                If lowestb = "" Then
+                                    lowestb = bitrate
                                 End If
-                                If sbr = "" Then
-                                    sbr = bitrate
+                                If highestb = "" Then
+                                    highestb = bitrate
                                 End If
 
-                                If Val(tbr) > Val(bitrate) Then
-                                    tbr = bitrate
+                                If Val(lowestb) > Val(bitrate) Then
+                                    lowestb = bitrate
                                 End If
-                                If Val(sbr) < Val(bitrate) Then
-                                    sbr = bitrate
+                                If Val(highestb) < Val(bitrate) Then
+                                    highestb = bitrate
                                 End If
-                                ' When either extreme is a VBR value, tbr takes the highest
+                                ' When either extreme is a VBR value, lowestb takes the highest
                                 ' bitrate so the single-label branch below is used.
-                                If bitratewr.bitrate_is_vbr(Val(tbr)) Then
+                                If bitratewr.bitrate_is_vbr(Val(lowestb)) Then
                                     vbr = True
-                                    tbr = sbr
+                                    lowestb = highestb
                                 End If
-                                If bitratewr.bitrate_is_vbr(Val(sbr)) Then
+                                If bitratewr.bitrate_is_vbr(Val(highestb)) Then
                                     vbr = True
-                                    tbr = sbr
+                                    lowestb = highestb
                                 End If
                             End If
                         End If
@@ -189,7 +189,7 @@ Public Class checkbitrates
                         'analyseer hier ook alleen de wma's
                         If InStr(LCase(cf), ".wma") Then
 
-                            lines = True
+                            iswma = True
                             cf = List1.Items(i) & "\" & cf
                             bitrate = ""
                             bitrate = GetWMAFileProperties(cf).Bitrate
@@ -203,23 +203,23 @@ Public Class checkbitrates
                             ' label.
                             If bitrate = 161 Then bitrate = 160
 
-                            i2 = i2 + bitrate
+                            totalhits = totalhits + bitrate
                             iab = iab + 1
 
 
                             If bitratewr.bitrate_is_vbr(bitrate) Then vbr = True
-                            If tbr = "" Then
-                                tbr = bitrate
+                            If lowestb = "" Then
+                                lowestb = bitrate
                             End If
-                            If sbr = "" Then
-                                sbr = bitrate
+                            If highestb = "" Then
+                                highestb = bitrate
                             End If
 
-                            If Val(tbr) > Val(bitrate) Then
-                                tbr = bitrate
+                            If Val(lowestb) > Val(bitrate) Then
+                                lowestb = bitrate
                             End If
-                            If Val(sbr) < Val(bitrate) Then
-                                sbr = bitrate
+                            If Val(highestb) < Val(bitrate) Then
+                                highestb = bitrate
                             End If
                         End If
 
@@ -237,33 +237,32 @@ Public Class checkbitrates
                             ' rest of this folder's files.
                             bitrate = CInt(bitrate.Substring(InStr(bitrate, "bitrate") + 7, 7))
                             If bitratewr.bitrate_is_vbr(bitrate) Then vbr = True
-                            i2 = i2 + bitrate
+                            totalhits = totalhits + bitrate
                             iab = iab + 1
 
 
-                            If tbr = "" Then
-                                tbr = bitrate
+                            If lowestb = "" Then
+                                lowestb = bitrate
                             End If
-                            If sbr = "" Then
-                                sbr = bitrate
+                            If highestb = "" Then
+                                highestb = bitrate
                             End If
 
-                            If Val(tbr) > Val(bitrate) Then
-                                tbr = bitrate
+                            If Val(lowestb) > Val(bitrate) Then
+                                lowestb = bitrate
                             End If
-                            If Val(sbr) < Val(bitrate) Then
-                                sbr = bitrate
+                            If Val(highestb) < Val(bitrate) Then
+                                highestb = bitrate
                             End If
 
 
                         End If
 
                         ' Any file name of the folder sets these markers, and the test is case
-                        ' sensitive. isdir, hasmp3s and formatone carry the FLAC, APE and MPC
-                        ' markers used below.
-                        If InStr(cf, ".flac") Then isdir = True
-                        If InStr(cf, ".ape") Then hasmp3s = True
-                        If InStr(cf, ".mpc") Then formatone = True
+                        ' sensitive.
+                        If InStr(cf, ".flac") Then isflac = True
+                        If InStr(cf, ".ape") Then isape = True
+                        If InStr(cf, ".mpc") Then ismpc = True
                     Next a
                 End If
             Catch ex2 As Exception
@@ -271,7 +270,7 @@ Public Class checkbitrates
 
             ' A folder with no readable bitrate gets no bitrate label. A lossless marker can still
             ' list it.
-            If tbr = "" And sbr = "" Then
+            If lowestb = "" And highestb = "" Then
                 skipfolder = True
             End If
             If skipfolder = False Then 'verwerk alleen de folders met resultaat
@@ -285,8 +284,8 @@ Public Class checkbitrates
                 albumname = Strings.Right(CType(temp, String), Len(temp) - slashpos)
 
                 source1 = Strings.Left(CType(temp, String), slashpos)
-                temp2 = False
-                If temp2 = False Then
+                skip = False
+                If skip = False Then
 
                     busy.Refresh()
 
@@ -332,22 +331,23 @@ Public Class checkbitrates
                         Next
                     Next
 
-                    ' iab is at least 1 here because tbr is set only after a bitrate is counted.
+                    ' iab is at least 1 here because lowestb is set only after a bitrate is
+                    ' counted.
                     ' For example, 128 and 193 average 160.5, which is stored as 160.
-                    averagebitrate = i2 / iab
+                    averagebitrate = totalhits / iab
                     'schrijf nu hier al het juiste formaat
 
-                    If tbr = sbr Or vbr = True Then
+                    If lowestb = highestb Or vbr = True Then
                         If vbr Then
                             writetext = Replace(bitratewriter.writeformat(2), "bitrate", averagebitrate)
                             albumname = Trim(CType(albumname, String)) & writetext
                         Else
-                            writetext = Replace(bitratewriter.writeformat(1), "bitrate", tbr)
+                            writetext = Replace(bitratewriter.writeformat(1), "bitrate", lowestb)
                             albumname = Trim(CType(albumname, String)) & writetext
                         End If
                     Else
-                        writetext = Replace(bitratewriter.writeformat(3), "lowbitrate", tbr)
-                        writetext = Replace(writetext, "highbitrate", sbr)
+                        writetext = Replace(bitratewriter.writeformat(3), "lowbitrate", lowestb)
+                        writetext = Replace(writetext, "highbitrate", highestb)
                         albumname = Trim(CType(albumname, String)) & writetext
                     End If
 
@@ -357,23 +357,23 @@ Public Class checkbitrates
             ' Each marker line replaces albumname with the full folder path, which is then listed
             ' as it is. The Replace removes an existing marker so it is not doubled. Later lines
             ' win, so WMA and Ogg labels override lossless markers.
-            If isdir Or hasmp3s Or formatone Or lines Or ogg Then source1 = ""
-            If isdir = True Then albumname = Replace(detectedone, " [FLAC]", "") & " [FLAC]"
-            If hasmp3s = True Then albumname = Replace(detectedone, " [APE]", "") & " [APE]"
-            If formatone = True Then albumname = Replace(detectedone, " [MPC]", "") & " [MPC]"
+            If isflac Or isape Or ismpc Or iswma Or ogg Then source1 = ""
+            If isflac = True Then albumname = Replace(detectedone, " [FLAC]", "") & " [FLAC]"
+            If isape = True Then albumname = Replace(detectedone, " [APE]", "") & " [APE]"
+            If ismpc = True Then albumname = Replace(detectedone, " [MPC]", "") & " [MPC]"
 
-            If lines = True Then
+            If iswma = True Then
                 If vbr Then
                     albumname = Replace(detectedone, " [wma " & averagebitrate & "k VBR]", "") & " [wma " & averagebitrate & "k VBR]"
                 Else
-                    albumname = Replace(detectedone, " [wma " & tbr & "k]", "") & " [wma " & tbr & "k]"
+                    albumname = Replace(detectedone, " [wma " & lowestb & "k]", "") & " [wma " & lowestb & "k]"
                 End If
             End If
             If ogg Then
                 If vbr Then
                     albumname = Replace(detectedone, " [ogg " & averagebitrate & "k VBR]", "") & " [ogg " & averagebitrate & "k VBR]"
                 Else
-                    albumname = Replace(detectedone, " [ogg " & tbr & "k]", "") & " [ogg " & tbr & "k]"
+                    albumname = Replace(detectedone, " [ogg " & lowestb & "k]", "") & " [ogg " & lowestb & "k]"
                 End If
             End If
 
