@@ -35,11 +35,10 @@ Public Class checkbitrates
         Dim ismpc As Boolean
         Dim vbr, iswma, isflac, isape As Boolean
         Dim lowestb, bitrate, detectedone, detectpattern As String
-        Dim temp As Object
         Dim highestb As String
         Dim writetext As String
         Dim newfile, cf As String
-        Dim albumname As Object
+        Dim albumname As String
         Dim source1 As String
         Dim i, a, detectloop, abitrate, abitrate2, totalhits, averagebitrate, slashpos, folderindex As Integer
         Dim skip, ogg As Boolean
@@ -67,7 +66,7 @@ Public Class checkbitrates
         Dim iab As Integer
         For iab = 0 To File1.Items.Count - 1
             ' This avoids a double backslash when the root is a drive root such as "C:\".
-            If (Strings.Right(Dir1.Path, 1) = "\") = False Then
+            If Strings.Right(Dir1.Path, 1) <> "\" Then
                 List2.Items.Add(Dir1.Path & "\" & File1.Items(iab))
             Else
                 List2.Items.Add(Dir1.Path & File1.Items(iab))
@@ -228,9 +227,7 @@ Public Class checkbitrates
                             ogg = True
                             cf = List1.Items(i) & "\" & cf
                             bitrate = ""
-                            Dim x As String
-                            x = ShortFileName(cf)
-                            bitrate = GetProcessText("ogginfo.exe", x, "")
+                            bitrate = GetProcessText("ogginfo.exe", ShortFileName(cf), "")
                             ' InStr is 1-based and Substring 0-based, so +7 starts one character
                             ' past the end of "bitrate" and CInt parses the next 7 characters. If
                             ' the text is missing or does not parse, the outer Catch drops the
@@ -275,15 +272,13 @@ Public Class checkbitrates
             End If
             If skipfolder = False Then 'verwerk alleen de folders met resultaat
 
-                temp = detectedone
-
                 ' For "D:\Music\Artist\Album", slashpos is 16, albumname is "Album" and source1 is
                 ' "D:\Music\Artist\".
-                slashpos = InStrRev(CType(temp, String), "\", -1, CompareMethod.Binary)
+                slashpos = InStrRev(detectedone, "\", -1, CompareMethod.Binary)
 
-                albumname = Strings.Right(CType(temp, String), Len(temp) - slashpos)
+                albumname = Strings.Right(detectedone, Len(detectedone) - slashpos)
 
-                source1 = Strings.Left(CType(temp, String), slashpos)
+                source1 = Strings.Left(detectedone, slashpos)
                 skip = False
                 If skip = False Then
 
@@ -293,11 +288,11 @@ Public Class checkbitrates
 
                         ' Existing VBR labels are stripped only when the name already contains vbr
                         ' or VBR, trying every value from 420 down to 0.
-                        If InStr(CType(albumname, String), "vbr") > 0 Or InStr(CType(albumname, String), "VBR") Then
+                        If InStr(albumname, "vbr") > 0 Or InStr(albumname, "VBR") > 0 Then
                             For abitrate = 420 To 0 Step -1
                                 detectpattern = Replace(bitratewriter.detectformat(detectloop), "bitrate", Trim(Str(abitrate)))
-                                If InStr(CType(albumname, String), detectpattern) > 0 Then
-                                    albumname = Replace(CType(albumname, String), detectpattern, "")
+                                If InStr(albumname, detectpattern) > 0 Then
+                                    albumname = Replace(albumname, detectpattern, "")
                                 End If
 
                             Next
@@ -312,8 +307,8 @@ Public Class checkbitrates
 
                                 detectpattern = Replace(bitratewriter.detectformat(detectloop), "lowbitrate", bitratewriter.bitrates(abitrate))
                                 detectpattern = Replace(detectpattern, "highbitrate", bitratewriter.bitrates(abitrate2))
-                                If InStr(CType(albumname, String), detectpattern) > 0 Then
-                                    albumname = Replace(CType(albumname, String), detectpattern, "")
+                                If InStr(albumname, detectpattern) > 0 Then
+                                    albumname = Replace(albumname, detectpattern, "")
                                 End If
 
                             Next
@@ -324,8 +319,8 @@ Public Class checkbitrates
                     For abitrate = 1 To bitratewriter.nrofbitrates
                         For detectloop = 1 To bitratewriter.nrofdetectformats
                             detectpattern = Replace(bitratewriter.detectformat(detectloop), "bitrate", bitratewriter.bitrates(abitrate))
-                            If InStr(CType(albumname, String), detectpattern) > 0 Then
-                                albumname = Replace(CType(albumname, String), detectpattern, "")
+                            If InStr(albumname, detectpattern) > 0 Then
+                                albumname = Replace(albumname, detectpattern, "")
                             End If
 
                         Next
@@ -340,15 +335,15 @@ Public Class checkbitrates
                     If lowestb = highestb Or vbr = True Then
                         If vbr Then
                             writetext = Replace(bitratewriter.writeformat(2), "bitrate", averagebitrate)
-                            albumname = Trim(CType(albumname, String)) & writetext
+                            albumname = Trim(albumname) & writetext
                         Else
                             writetext = Replace(bitratewriter.writeformat(1), "bitrate", lowestb)
-                            albumname = Trim(CType(albumname, String)) & writetext
+                            albumname = Trim(albumname) & writetext
                         End If
                     Else
                         writetext = Replace(bitratewriter.writeformat(3), "lowbitrate", lowestb)
                         writetext = Replace(writetext, "highbitrate", highestb)
-                        albumname = Trim(CType(albumname, String)) & writetext
+                        albumname = Trim(albumname) & writetext
                     End If
 
                 End If
@@ -431,8 +426,7 @@ Public Class checkbitrates
     End Sub
     Private Function GetWMAFileProperties(ByVal fileName As String) As WMAFileInfo
         ' Get the bitrate of the WMA file
-        Dim fileInfo As WMAFileInfo = WMFSDKCalls.GetAttributes(fileName)
-        Return fileInfo
+        Return WMFSDKCalls.GetAttributes(fileName)
 
     End Function
     ' Funktion zum Abrufen des Textes
