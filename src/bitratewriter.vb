@@ -200,7 +200,7 @@ Public Class bitratewriter
         Dim vbrtext As String
         Dim outputstring As Object
         Dim formatstring As String
-        Dim ccbr As Boolean
+        Dim isape As Boolean
         Dim AvBitrate As Integer
         Dim iswma As Boolean
         Dim isflac As Boolean
@@ -209,7 +209,7 @@ Public Class bitratewriter
         Dim skip As Boolean
         Dim ogg As Boolean
         Dim message As String
-        Dim fso As ShazamMP3.cMP3File
+        Dim audiofile As ShazamMP3.cMP3File
 
 
         Me.Cursor = Cursors.WaitCursor
@@ -285,7 +285,7 @@ Public Class bitratewriter
         filetextinfo = filetextinfo & Chr(13) & Chr(10)
         Dim errorslog As Boolean
 
-        fso = New ShazamMP3.cMP3FileClass
+        audiofile = New ShazamMP3.cMP3FileClass
         fb.ProgressBar1.Maximum = List1.Items.Count
         fb.ProgressBar1.Value = 0
 
@@ -324,7 +324,7 @@ Public Class bitratewriter
 
             isflac = False
 
-            ccbr = False
+            isape = False
 
             ismpc = False
 
@@ -361,15 +361,15 @@ Public Class bitratewriter
                             ' An MP3 that cannot be read sets bitrate to -1, and the test below
                             ' then skips it. It adds nothing to the totals or the min/max.
                             Try
-                                fso.ReadFile(ft)
-                                bitrate = fso.MPEGHeader.Bitrate
+                                audiofile.ReadFile(ft)
+                                bitrate = audiofile.MPEGHeader.Bitrate
                             Catch ex As Exception
                                 bitrate = -1
                             End Try
 
                             If bitrate >= 0 Then
 
-                                If fso.MPEGHeader.VBR Then isvbr = True
+                                If audiofile.MPEGHeader.VBR Then isvbr = True
 
 
                                 If bitrate_is_vbr(bitrate) Then
@@ -516,7 +516,7 @@ Public Class bitratewriter
                         End If
 
                         If InStr(ft, ".ape") Then
-                            ccbr = True
+                            isape = True
                         End If
 
                         If InStr(ft, ".mpc") Then
@@ -656,7 +656,7 @@ Public Class bitratewriter
             ' line overwrites outputstring, so MPC wins over APE, which wins over FLAC, and WMA
             ' and OGG below override all three.
             If isflac = True Then outputstring = Replace(CurFolder, " [FLAC]", "") & " [FLAC]"
-            If ccbr = True Then outputstring = Replace(CurFolder, " [APE]", "") & " [APE]"
+            If isape = True Then outputstring = Replace(CurFolder, " [APE]", "") & " [APE]"
             If ismpc = True Then outputstring = Replace(CurFolder, " [MPC]", "") & " [MPC]"
 
             If iswma = True Then
@@ -678,7 +678,7 @@ Public Class bitratewriter
             End If
 
             ' This rename uses the full folder path, not the trimmed last segment.
-            If isflac = True Or ccbr = True Or ismpc = True Or iswma = True Or ogg = True Then
+            If isflac = True Or isape = True Or ismpc = True Or iswma = True Or ogg = True Then
                 Try
                     Rename(CurFolder, outputstring)
 
@@ -742,7 +742,7 @@ Public Class bitratewriter
         Dim vbrtext As String
         Dim outputstring As Object
         Dim formatstring As String
-        Dim ccbr As Boolean
+        Dim isape As Boolean
 
         Dim AvBitrate As Integer
         Dim iswma As Boolean
@@ -752,7 +752,7 @@ Public Class bitratewriter
         Dim ogg As Boolean
         Dim message As String
 
-        Dim fso As ShazamMP3.cMP3File
+        Dim audiofile As ShazamMP3.cMP3File
 
 
         Dim skip, aborted, errorslog As Boolean
@@ -831,7 +831,7 @@ Public Class bitratewriter
         filetextinfo = filetextinfo & Chr(13) & Chr(10)
 
 
-        fso = New ShazamMP3.cMP3FileClass
+        audiofile = New ShazamMP3.cMP3FileClass
 
         fb.ProgressBar1.Maximum = List1.Items.Count
         fb.ProgressBar1.Value = 0
@@ -861,7 +861,7 @@ Public Class bitratewriter
             hitsnumber = 0
 
             isflac = False
-            ccbr = False
+            isape = False
             ismpc = False
             iswma = False
             ogg = False
@@ -890,15 +890,15 @@ Public Class bitratewriter
                             bitrate = ""
 
                             Try
-                                fso.ReadFile(ft)
-                                bitrate = fso.MPEGHeader.Bitrate
+                                audiofile.ReadFile(ft)
+                                bitrate = audiofile.MPEGHeader.Bitrate
                             Catch ex As Exception
                                 bitrate = -1
                             End Try
 
                             If bitrate >= 0 Then
 
-                                If fso.MPEGHeader.VBR Then isvbr = True
+                                If audiofile.MPEGHeader.VBR Then isvbr = True
 
                                 If bitrate_is_vbr(bitrate) Then
                                     isvbr = True
@@ -1018,7 +1018,7 @@ Public Class bitratewriter
                         End If
 
                         If InStr(ft, ".ape") Then
-                            ccbr = True
+                            isape = True
                         End If
 
                         If InStr(ft, ".mpc") Then
@@ -1122,7 +1122,7 @@ Public Class bitratewriter
 
                 ' Folders holding WMA, OGG, FLAC, APE or MPC files skip the generic rename. They
                 ' get their fixed-style tag below.
-                If iswma = False And ogg = False And isflac = False And ccbr = False And ismpc = False Then
+                If iswma = False And ogg = False And isflac = False And isape = False And ismpc = False Then
                     Try
                         If highestb <> "" Then
                             outputstring = Microsoft.VisualBasic.Left(output, DelimiterPos) + outputstring
@@ -1142,7 +1142,7 @@ Public Class bitratewriter
 
 
             If isflac = True Then outputstring = Replace(CurFolder, " [FLAC]", "") & " [FLAC]"
-            If ccbr = True Then outputstring = Replace(CurFolder, " [APE]", "") & " [APE]"
+            If isape = True Then outputstring = Replace(CurFolder, " [APE]", "") & " [APE]"
             If ismpc = True Then outputstring = Replace(CurFolder, " [MPC]", "") & " [MPC]"
 
             If iswma = True Then
@@ -1173,7 +1173,7 @@ Public Class bitratewriter
             End If
 
 
-            If isflac = True Or ccbr = True Or ismpc = True Or iswma = True Or ogg = True Then
+            If isflac = True Or isape = True Or ismpc = True Or iswma = True Or ogg = True Then
 
                 Try
                     Rename(CurFolder, outputstring)
@@ -1679,27 +1679,27 @@ Public Class bitratewriter
     Function hasbitrate(ByVal albumpath As String) As Boolean
         Dim i As Integer
         Dim outputstring As String
-        Dim isvbr As Boolean
+        Dim tagged As Boolean
         Dim DelimiterPos As Integer
 
         DelimiterPos = InStrRev(CStr(albumpath), "\")
         outputstring = Microsoft.VisualBasic.Right(albumpath, Len(albumpath) - DelimiterPos)
 
-        isvbr = False
+        tagged = False
 
-        If InStr(LCase(outputstring), "vbr") Then isvbr = True
+        If InStr(LCase(outputstring), "vbr") Then tagged = True
 
-        If isvbr = False Then
+        If tagged = False Then
 
             For i = 1 To nrofbitrates
 
                 If InStr(outputstring, bitrates(i)) Then
-                    isvbr = True
+                    tagged = True
                 End If
             Next
         End If
 
-        hasbitrate = isvbr
+        hasbitrate = tagged
 
     End Function
 
