@@ -308,9 +308,8 @@ Public Class bitratewriter
 
             fb.ProgressBar1.Increment(1)
 
-            ' Count - (i + 1) + 1 reduces to Count - i. With 10 albums, i = 9 gives "1 of 10" and
-            ' i = 0 gives "10 of 10".
-            fb.Text = "Processing album " & List1.Items.Count - (i + 1) + 1 & " of " & List1.Items.Count
+            ' With 10 albums, i = 9 gives "1 of 10" and i = 0 gives "10 of 10".
+            fb.Text = "Processing album " & List1.Items.Count - i & " of " & List1.Items.Count
 
             lowestb = ""
             highestb = ""
@@ -563,7 +562,7 @@ Public Class bitratewriter
                         ' not trigger it. Every number from 420 down to 0 is tried in each detect
                         ' format, so longer numbers such as 192 are removed before shorter ones
                         ' such as 19.
-                        If (InStr(outputstring, "vbr") > 0 = True) Or (InStr(outputstring, "VBR")) Then
+                        If InStr(outputstring, "vbr") > 0 Or InStr(outputstring, "VBR") > 0 Then
                             For j = 420 To 0 Step -1
 
                                 vbrtext = Replace(detectformat(p), "bitrate", Trim(Str(j)))
@@ -661,9 +660,9 @@ Public Class bitratewriter
 
             If iswma = True Then
                 If isvbr Then
-                    outputstring = Replace(CStr(CurFolder), " [wma " & AvBitrate & "k VBR]", "") & " [wma " & AvBitrate & "k VBR]"
+                    outputstring = Replace(CurFolder, " [wma " & AvBitrate & "k VBR]", "") & " [wma " & AvBitrate & "k VBR]"
                 Else
-                    outputstring = Replace(CStr(CurFolder), " [wma " & lowestb & "k]", "") & " [wma " & lowestb & "k]"
+                    outputstring = Replace(CurFolder, " [wma " & lowestb & "k]", "") & " [wma " & lowestb & "k]"
                 End If
 
             End If
@@ -673,7 +672,7 @@ Public Class bitratewriter
                 If isvbr Then
                     outputstring = Replace(CurFolder, " [ogg " & AvBitrate & "k VBR]", "") & " [ogg " & AvBitrate & "k VBR]"
                 Else
-                    outputstring = Replace(CStr(CurFolder), " [ogg " & lowestb & "k]", "") & " [ogg " & lowestb & "k]"
+                    outputstring = Replace(CurFolder, " [ogg " & lowestb & "k]", "") & " [ogg " & lowestb & "k]"
                 End If
             End If
 
@@ -849,7 +848,7 @@ Public Class bitratewriter
 
             fb.ProgressBar1.Increment(1)
 
-            fb.Text = "Processing album " & List1.Items.Count - (i + 1) + 1 & " of " & List1.Items.Count
+            fb.Text = "Processing album " & List1.Items.Count - i & " of " & List1.Items.Count
 
             lowestb = ""
             highestb = ""
@@ -1057,7 +1056,7 @@ Public Class bitratewriter
 
                     'look for vbrs
                     For p = 1 To nrofdetectformats
-                        If (InStr(outputstring, "vbr") > 0 = True) Or (InStr(outputstring, "VBR")) Then
+                        If InStr(outputstring, "vbr") > 0 Or InStr(outputstring, "VBR") > 0 Then
                             For j = 420 To 0 Step -1
 
                                 vbrtext = Replace(detectformat(p), "bitrate", Trim(Str(j)))
@@ -1148,11 +1147,11 @@ Public Class bitratewriter
             If iswma = True Then
 
                 If isvbr Then
-                    outputstring = Replace(CStr(CurFolder), " [wma " & AvBitrate & "k VBR]", "") & " [wma " & AvBitrate & "k VBR]"
+                    outputstring = Replace(CurFolder, " [wma " & AvBitrate & "k VBR]", "") & " [wma " & AvBitrate & "k VBR]"
 
                 Else
 
-                    outputstring = Replace(CStr(CurFolder), " [wma " & lowestb & "k]", "") & " [wma " & lowestb & "k]"
+                    outputstring = Replace(CurFolder, " [wma " & lowestb & "k]", "") & " [wma " & lowestb & "k]"
 
                 End If
 
@@ -1167,7 +1166,7 @@ Public Class bitratewriter
 
                 Else
 
-                    outputstring = Replace(CStr(CurFolder), " [ogg " & lowestb & "k]", "") & " [ogg " & lowestb & "k]"
+                    outputstring = Replace(CurFolder, " [ogg " & lowestb & "k]", "") & " [ogg " & lowestb & "k]"
 
                 End If
             End If
@@ -1307,7 +1306,7 @@ Public Class bitratewriter
 
             fb.ProgressBar1.Increment(1)
 
-            fb.Text = "Processing album " & List1.Items.Count - (i + 1) + 1 & " of " & List1.Items.Count
+            fb.Text = "Processing album " & List1.Items.Count - i & " of " & List1.Items.Count
 
             flac = False
             ape = False
@@ -1336,7 +1335,7 @@ Public Class bitratewriter
 
                 For k = 1 To nrofdetectformats
 
-                    If (InStr(outputstring2, "vbr") > 0 = True) Or (InStr(outputstring2, "VBR")) Then
+                    If InStr(outputstring2, "vbr") > 0 Or InStr(outputstring2, "VBR") > 0 Then
 
                         For j = 420 To 0 Step -1
 
@@ -1682,7 +1681,7 @@ Public Class bitratewriter
         Dim tagged As Boolean
         Dim DelimiterPos As Integer
 
-        DelimiterPos = InStrRev(CStr(albumpath), "\")
+        DelimiterPos = InStrRev(albumpath, "\")
         outputstring = Microsoft.VisualBasic.Right(albumpath, Len(albumpath) - DelimiterPos)
 
         tagged = False
@@ -1867,9 +1866,7 @@ Public Class bitratewriter
 
     End Sub
     Private Overloads Function GetWMAFileProperties(ByVal fileName As String) As WMAFileInfo
-        Dim wmaInfo As WMAFileInfo = WMFSDKCalls.GetAttributes(fileName)
-
-        Return (wmaInfo)
+        Return WMFSDKCalls.GetAttributes(fileName)
 
     End Function
 
