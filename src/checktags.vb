@@ -4,7 +4,7 @@ Public Class checktags
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub checkbitrates_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub checktags_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim artistname As String, pathname As String
         Dim count As Integer
         Dim nofirstartist As Boolean
@@ -24,7 +24,7 @@ Public Class checktags
         ' Load runs before the form appears, so the form is shown here to stay visible during the
         ' long scan.
         Me.Show()
-        Me.Cursor() = Cursors.WaitCursor
+        Me.Cursor = Cursors.WaitCursor
 
         Dim busybox As New busybox
         busybox.Owner = Me
@@ -98,7 +98,7 @@ Public Class checktags
             mp3folder = List1.Items(x)
             notags = False
             nofirstartist = False
-            busybox.Currentfoldername.Text() = mp3folder
+            busybox.Currentfoldername.Text = mp3folder
             busybox.Refresh()
             File1.Path = mp3folder
             If File1.Items.Count > 0 Then
@@ -153,7 +153,7 @@ Public Class checktags
 
         busybox.Close()
         Me.Focus()
-        Me.Cursor() = Cursors.Default
+        Me.Cursor = Cursors.Default
 
       
         MessageBox.Show(Me, "All albums processed.", "Done")
@@ -166,11 +166,11 @@ Public Class checktags
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' FileMode.Create overwrites any earlier list at this fixed path.
         Dim fs As New System.IO.FileStream("C:\checked albums.txt", System.IO.FileMode.Create)
-        Dim sw As New System.IO.StreamWriter(CType(fs, System.IO.Stream))
+        Dim sw As New System.IO.StreamWriter(fs)
         Dim sFolder As String
         Dim item1
 
-        Me.Cursor() = Cursors.WaitCursor
+        Me.Cursor = Cursors.WaitCursor
         sw.WriteLine("")
         sw.WriteLine(Label2.Text)
         sw.WriteLine("")
@@ -183,7 +183,7 @@ Public Class checktags
         ' Closing the writer first flushes its buffer into the stream.
         sw.Close()
         fs.Close()
-        Me.Cursor() = Cursors.Default
+        Me.Cursor = Cursors.Default
         MsgBox("The list with checked albums from the selected directory is" & vbNewLine & _
                "saved as C:\checked albums.txt.", MsgBoxStyle.OKOnly, "Album list saved")
     End Sub
@@ -193,7 +193,7 @@ Public Class checktags
         Dim item As Object
 
 
-        Me.Cursor() = Cursors.WaitCursor
+        Me.Cursor = Cursors.WaitCursor
         For Each item In folders.Items
             sFolder = item.ToString()
             Try
@@ -205,7 +205,7 @@ Public Class checktags
             End Try
 
         Next
-        Me.Cursor() = Cursors.Default
+        Me.Cursor = Cursors.Default
         MsgBox("All folders are marked as =NO TAGS=")
         Me.Close()
     End Sub
