@@ -76,8 +76,8 @@ Module Module1
         Dim strID3Check As New VB6.FixedLengthString(4)
         Dim Junk As Byte
         FileOpen(intFileNumber, filename, OpenMode.Binary, OpenAccess.Read)
-        Dim Temp As Integer = LOF(intFileNumber)
-        If (Temp < 256) Then
+        Dim FileLength As Integer = LOF(intFileNumber)
+        If (FileLength < 256) Then
             FileClose(intFileNumber)
         End If
         If Not ReadHeader Then GoTo 5
@@ -104,8 +104,7 @@ Module Module1
             For n = 1 To 4
                 FileGet(1, b(n), (FilePosition + 43) + n)
             Next
-            Dim s As String = ByteToBit(b)
-            FrameCount = BinToDec(s)
+            FrameCount = BinToDec(ByteToBit(b))
             GetMP3Info.Frames = FrameCount
         Else
             GetMP3Info.VBR = False
@@ -121,7 +120,7 @@ Module Module1
         Dim strTagArea As New VB6.FixedLengthString(256)
         ' Reads the last 256 bytes. The ID3v1 tag is the final 128 of them, from position 129, and
         ' begins with "TAG".
-        FileGet(intFileNumber, strTagArea.Value, Temp - 255, False)
+        FileGet(intFileNumber, strTagArea.Value, FileLength - 255, False)
         FileClose(intFileNumber)
         REM Get MP3-Tag
         Dim PosTAG
@@ -151,12 +150,11 @@ Module Module1
 10:
         FileClose(intFileNumber)
         ' When ReadHeader is false, b is all zeros and the result is an empty string.
-        Dim s2 As String = ByteToBit(b)
-        Return (s2)
+        Return ByteToBit(b)
     End Function
     Public Function ReadMP3(ByRef filename As String, ByRef ReadTag As Boolean, ByRef ReadHeader As Boolean) As MP3Info
         On Error Resume Next
-        Dim s As Object, avBit As Object, Tst, Duration As Object, VersionID, LayerID, [protected] As Object, Freq As Object, Padding As Object, Mode As Object, EmphasisText, copyright, original, privat
+        Dim s As Object, avBit As Object, Duration As Object, VersionID, LayerID, [protected] As Object, Freq As Object, Padding As Object, Mode As Object, EmphasisText, copyright, original, privat
         s = BinaryHeader(filename, ReadTag, ReadHeader)
         If ReadHeader = False Then Return (GetMP3Info)
         REM Get VersionNr
@@ -191,11 +189,9 @@ Module Module1
             ' / 1000 / 144 = 122.5.
             avBit = FileLen(filename) * Freq / Int(GetMP3Info.Frames) / 1000 / tmpArray(LayerID)
         Else
-            Dim Tmp As String
             ' Version and layer are joined as text, so "1" & "3" gives 13 for MPEG-1 Layer III.
             ' Index 0 of each table is the free-format bitrate.
-            Tmp = VersionID & LayerID
-            Select Case Val(Tmp)
+            Select Case Val(VersionID & LayerID)
                 Case 11
                     tmpArray = New Object() {0, 32, 64, 96, 128, 160, 192, 224, 256, 288, 320, 352, 384, 416, 448}
                 Case 12
@@ -223,8 +219,7 @@ Module Module1
         ' Bits divided by kbps gives milliseconds. For example, 4,000,000 bytes at 128 kbps is
         ' 32,000,000 / 128 = 250,000 ms, so Duration is 250 seconds. The whole file length is
         ' used, tag included.
-        Tst = (FileLen(filename) * 8) / avBit
-        Duration = Int(Tst / 1000)
+        Duration = Int((FileLen(filename) * 8) / avBit / 1000)
         GetMP3Info.Bitrate = avBit
         GetMP3Info.CRC = [protected]
         GetMP3Info.Duration = Duration
