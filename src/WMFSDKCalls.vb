@@ -37,7 +37,7 @@ Public Class WMFSDKCalls
             ' cast the editor to the header info 3 interface
             _headerInfo = CType(_editor, WMFSDKWrapper.IWMHeaderInfo3)
             ' get the bitrate
-            b = GetAttributeByName(CType(_headerInfo, WMFSDKWrapper.IWMHeaderInfo3), "bitrate", _type)
+            b = GetAttributeByName(_headerInfo, "bitrate", _type)
             ' Each type check guards its conversion, because the buffer layout is only known once
             ' pType says DWORD, STRING, QWORD or BINARY.
             If _type = WMFSDKWrapper.WMT_ATTR_DATATYPE.WMT_TYPE_DWORD Then
@@ -47,25 +47,25 @@ Public Class WMFSDKCalls
             End If
 
             ' get the album title
-            b = GetAttributeByName(CType(_headerInfo, WMFSDKWrapper.IWMHeaderInfo3), "WM/AlbumTitle", _type)
+            b = GetAttributeByName(_headerInfo, "WM/AlbumTitle", _type)
             If _type = WMFSDKWrapper.WMT_ATTR_DATATYPE.WMT_TYPE_STRING Then
                 attributes.AlbumTitle = ConvertToString(b)
             End If
 
             ' get the genre
-            b = GetAttributeByName(CType(_headerInfo, WMFSDKWrapper.IWMHeaderInfo3), "WM/Genre", _type)
+            b = GetAttributeByName(_headerInfo, "WM/Genre", _type)
             If _type = WMFSDKWrapper.WMT_ATTR_DATATYPE.WMT_TYPE_STRING Then
                 attributes.Genre = ConvertToString(b)
             End If
 
             ' get the artist
-            b = GetAttributeByName(CType(_headerInfo, WMFSDKWrapper.IWMHeaderInfo3), "Author", _type)
+            b = GetAttributeByName(_headerInfo, "Author", _type)
             If _type = WMFSDKWrapper.WMT_ATTR_DATATYPE.WMT_TYPE_STRING Then
                 attributes.Authors = ConvertToString(b)
             End If
 
             ' get the track number
-            b = GetAttributeByName(CType(_headerInfo, WMFSDKWrapper.IWMHeaderInfo3), "WM/Track", _type)
+            b = GetAttributeByName(_headerInfo, "WM/Track", _type)
             If _type = WMFSDKWrapper.WMT_ATTR_DATATYPE.WMT_TYPE_DWORD Then
                 attributes.Track = Convert.ToInt64(BitConverter.ToUInt32(b, 0))
                 ' wmsdk indexes from 0 while explorer, ipod, etc index from 1
@@ -73,13 +73,13 @@ Public Class WMFSDKCalls
             End If
 
             ' get the title
-            b = GetAttributeByName(CType(_headerInfo, WMFSDKWrapper.IWMHeaderInfo3), "Title", _type)
+            b = GetAttributeByName(_headerInfo, "Title", _type)
             If _type = WMFSDKWrapper.WMT_ATTR_DATATYPE.WMT_TYPE_STRING Then
                 attributes.Title = ConvertToString(b)
             End If
 
             ' get the year
-            b = GetAttributeByName(CType(_headerInfo, WMFSDKWrapper.IWMHeaderInfo3), "WM/Year", _type)
+            b = GetAttributeByName(_headerInfo, "WM/Year", _type)
             If _type = WMFSDKWrapper.WMT_ATTR_DATATYPE.WMT_TYPE_STRING Then
                 Try
                     ' A year that is not a whole number makes CInt throw, and the field then stays
@@ -91,20 +91,20 @@ Public Class WMFSDKCalls
             End If
 
             ' get the composer
-            b = GetAttributeByName(CType(_headerInfo, WMFSDKWrapper.IWMHeaderInfo3), "WM/Composer", _type)
+            b = GetAttributeByName(_headerInfo, "WM/Composer", _type)
             If _type = WMFSDKWrapper.WMT_ATTR_DATATYPE.WMT_TYPE_STRING Then
                 attributes.Composers = ConvertToString(b)
             End If
 
             ' get the duration
-            b = GetAttributeByName(CType(_headerInfo, WMFSDKWrapper.IWMHeaderInfo3), "Duration", _type)
+            b = GetAttributeByName(_headerInfo, "Duration", _type)
             If _type = WMFSDKWrapper.WMT_ATTR_DATATYPE.WMT_TYPE_QWORD Then
                 ' The value counts 100-nanosecond units, so a 3-minute track reads 1,800,000,000.
                 attributes.Duration = Convert.ToDecimal(BitConverter.ToUInt64(b, 0))
             End If
 
             ' get the TOC from the WM/MCDI attribute
-            b = GetAttributeByName(CType(_headerInfo, WMFSDKWrapper.IWMHeaderInfo3), "WM/MCDI", _type)
+            b = GetAttributeByName(_headerInfo, "WM/MCDI", _type)
             If _type = WMFSDKWrapper.WMT_ATTR_DATATYPE.WMT_TYPE_BINARY Then
                 ' Gives hyphen-separated hex pairs, so bytes 01 0A become "01-0A".
                 attributes.TOC = BitConverter.ToString(b, 0)
