@@ -82,14 +82,11 @@ Namespace musicXP
         Implements IEnumerator
         Private baseEnumerator As IEnumerator
 
-        Private temp As IEnumerable
-
         Public Sub New(ByVal mappings As MusicFileInfoCollection)
             ' Going through IEnumerable reaches CollectionBase's own enumerator. Calling the
             ' class's GetEnumerator here would build another MusicFileInfoEnumerator and recurse
             ' without end.
-            temp = mappings
-            baseEnumerator = temp.GetEnumerator
+            baseEnumerator = CType(mappings, IEnumerable).GetEnumerator
 
         End Sub
 
