@@ -34,7 +34,7 @@ Public Class checkbitrates
         Cursor = Cursors.WaitCursor
         Dim ismpc As Boolean
         Dim vbr, iswma, isflac, isape As Boolean
-        Dim lowestb, bitrate, detectedone, detectpattern As String
+        Dim lowestb, bitrate, CurFolder, detectpattern As String
         Dim highestb As String
         Dim writetext As String
         Dim newfile, cf As String
@@ -53,12 +53,12 @@ Public Class checkbitrates
         List2.Items.Clear()
 
         Dim bitratewr As New bitratewriter
-        Dim folderstowrite As Object
+        Dim rootfolder As Object
         ' The root comes from the shared bitratewriter field. The bitratewr instance is used only
         ' for bitrate_is_vbr.
-        folderstowrite = bitratewriter.selectedfolder
-        Me.Dir1.Path = folderstowrite
-        Me.Label2.Text = "All albums in folder " & folderstowrite
+        rootfolder = bitratewriter.selectedfolder
+        Me.Dir1.Path = rootfolder
+        Me.Label2.Text = "All albums in folder " & rootfolder
         Me.Refresh()
         Dir1.Refresh()
         Me.File1.Path = Me.Dir1.Path
@@ -117,11 +117,11 @@ Public Class checkbitrates
             ismpc = False
             iswma = False
             ogg = False
-            detectedone = List1.Items(i)
-            busy.Currentfoldername.Text = detectedone
+            CurFolder = List1.Items(i)
+            busy.Currentfoldername.Text = CurFolder
             busy.Refresh()
             Try
-                Me.File1.Path = detectedone '-voor elke folder in de hoofdfolder
+                Me.File1.Path = CurFolder '-voor elke folder in de hoofdfolder
 
                 newfile = ""
                 totalhits = 0
@@ -274,11 +274,11 @@ Public Class checkbitrates
 
                 ' For "D:\Music\Artist\Album", slashpos is 16, albumname is "Album" and source1 is
                 ' "D:\Music\Artist\".
-                slashpos = InStrRev(detectedone, "\", -1, CompareMethod.Binary)
+                slashpos = InStrRev(CurFolder, "\", -1, CompareMethod.Binary)
 
-                albumname = Strings.Right(detectedone, Len(detectedone) - slashpos)
+                albumname = Strings.Right(CurFolder, Len(CurFolder) - slashpos)
 
-                source1 = Strings.Left(detectedone, slashpos)
+                source1 = Strings.Left(CurFolder, slashpos)
                 skip = False
                 If skip = False Then
 
@@ -353,22 +353,22 @@ Public Class checkbitrates
             ' as it is. The Replace removes an existing marker so it is not doubled. Later lines
             ' win, so WMA and Ogg labels override lossless markers.
             If isflac Or isape Or ismpc Or iswma Or ogg Then source1 = ""
-            If isflac = True Then albumname = Replace(detectedone, " [FLAC]", "") & " [FLAC]"
-            If isape = True Then albumname = Replace(detectedone, " [APE]", "") & " [APE]"
-            If ismpc = True Then albumname = Replace(detectedone, " [MPC]", "") & " [MPC]"
+            If isflac = True Then albumname = Replace(CurFolder, " [FLAC]", "") & " [FLAC]"
+            If isape = True Then albumname = Replace(CurFolder, " [APE]", "") & " [APE]"
+            If ismpc = True Then albumname = Replace(CurFolder, " [MPC]", "") & " [MPC]"
 
             If iswma = True Then
                 If vbr Then
-                    albumname = Replace(detectedone, " [wma " & averagebitrate & "k VBR]", "") & " [wma " & averagebitrate & "k VBR]"
+                    albumname = Replace(CurFolder, " [wma " & averagebitrate & "k VBR]", "") & " [wma " & averagebitrate & "k VBR]"
                 Else
-                    albumname = Replace(detectedone, " [wma " & lowestb & "k]", "") & " [wma " & lowestb & "k]"
+                    albumname = Replace(CurFolder, " [wma " & lowestb & "k]", "") & " [wma " & lowestb & "k]"
                 End If
             End If
             If ogg Then
                 If vbr Then
-                    albumname = Replace(detectedone, " [ogg " & averagebitrate & "k VBR]", "") & " [ogg " & averagebitrate & "k VBR]"
+                    albumname = Replace(CurFolder, " [ogg " & averagebitrate & "k VBR]", "") & " [ogg " & averagebitrate & "k VBR]"
                 Else
-                    albumname = Replace(detectedone, " [ogg " & lowestb & "k]", "") & " [ogg " & lowestb & "k]"
+                    albumname = Replace(CurFolder, " [ogg " & lowestb & "k]", "") & " [ogg " & lowestb & "k]"
                 End If
             End If
 
@@ -376,7 +376,7 @@ Public Class checkbitrates
             If albumname <> "" Then
                 ' Paths are shown relative to the chosen root. For a folder directly under the
                 ' root, source1 becomes empty.
-                folders.Items.Add(Replace(source1, folderstowrite.TrimEnd("\"c) + "\", "") + albumname)
+                folders.Items.Add(Replace(source1, rootfolder.TrimEnd("\"c) + "\", "") + albumname)
                 folders.Refresh()
             End If
         Next i
