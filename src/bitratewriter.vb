@@ -347,11 +347,11 @@ Public Class bitratewriter
 
                     For p = 0 To File1.Items.Count - 1
 
-                        ' Lower-casing lets ".MP3" match too. The lower-cased name is then used in
-                        ' the full path, which Windows matches without regard to case.
-                        ft = File1.Items(p).ToLower()
+                        ' The extension tests lower-case the name, so ".MP3" matches too. The name
+                        ' itself keeps its case for the full path.
+                        ft = File1.Items(p)
 
-                        If InStr(ft, ".mp3") Then
+                        If InStr(LCase(ft), ".mp3") Then
 
                             ft = List1.Items.Item(i) & "\" & ft
 
@@ -510,15 +510,15 @@ Public Class bitratewriter
                             End If
                         End If
 
-                        If InStr(ft, ".flac") Then
+                        If InStr(LCase(ft), ".flac") Then
                             isflac = True
                         End If
 
-                        If InStr(ft, ".ape") Then
+                        If InStr(LCase(ft), ".ape") Then
                             isape = True
                         End If
 
-                        If InStr(ft, ".mpc") Then
+                        If InStr(LCase(ft), ".mpc") Then
                             ismpc = True
 
                         End If

@@ -13,15 +13,17 @@ Public Class RenameTests
         VbrMp3(Path.Combine(root, "Variable", "1.mp3"))
         Mp3(Path.Combine(root, "Artist", "Album", "1.mp3"), 192)
         Save(Path.Combine(root, "Lossless", "1.flac"), New Byte(9) {})
+        Mp3(Path.Combine(root, "Loud", "01 Loud.mp3"), 128)
         File.Copy(DataFile("album.ogg"), Path.Combine(Directory.CreateDirectory(Path.Combine(root, "Vorbis")).FullName, "1.ogg"))
         File.Copy(DataFile("vbr.ogg"), Path.Combine(root, "Vorbis", "2.ogg"))
-        Dim tagged As String() = {"Artist", "Constant [128k]", "Lossless [FLAC]", "Mixed [128-192k]", "Variable [150k VBR]", "Vorbis [ogg 152k VBR]"}
+        Dim tagged As String() = {"Artist", "Constant [128k]", "Lossless [FLAC]", "Loud [128k]", "Mixed [128-192k]", "Variable [150k VBR]", "Vorbis [ogg 152k VBR]"}
         Using answers As New Dialogs
             Dim form As Project1.bitratewriter = Start(answers, root)
             For pass As Integer = 1 To 2
                 Run(form, "write_bitrates")
                 Assert.Equal(tagged, Folders(root))
                 Assert.Equal({"Album [192k]"}, Folders(Path.Combine(root, "Artist")))
+                Assert.Equal({"01 Loud.mp3"}, Directory.GetFiles(Path.Combine(root, "Loud [128k]")).Select(Function(f) Path.GetFileName(f)))
                 Assert.Equal("Done: All albums processed.", answers.Messages.Last())
             Next
             form.Close()
